@@ -69,6 +69,9 @@ Public Class VideoWindow
             SetupFontsForOs(Me)
         End If
 
+        ' Under Mono, CenterScreen would be applied after Load, over the placement below.
+        Me.StartPosition = FormStartPosition.Manual
+
         ' This runs after the font setup so that centering uses the form's size after any font
         ' change.
         SetupScreenCentering(Me, Me._MoveToSecondaryDisplay)
