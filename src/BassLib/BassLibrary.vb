@@ -87,9 +87,9 @@ Public Shared Property ThrowErrorsAsException() As Boolean
         Get
             ' lazy loading, only do it when needed
             If _SupportedFileExtensions = "" Then
-                ' Nothing is passed here, not loadedPlugIns, and the cached list is extended with
+                ' Like FileFilter, read this only after InitBass; the cached list is extended with
                 ' the karaoke and video extensions handled outside BASS.
-                _SupportedFileExtensions = Un4seen.Bass.Utils.BASSAddOnGetSupportedFileExtensions(Nothing)
+                _SupportedFileExtensions = Un4seen.Bass.Utils.BASSAddOnGetSupportedFileExtensions(loadedPlugIns)
                 _SupportedFileExtensions &= " .cdg .kgz .wmv .dvr-ms"
             End If
 
@@ -102,20 +102,20 @@ Public Shared Property ThrowErrorsAsException() As Boolean
     Public Shared Function IsVideoFile(ByVal filename As String) As Boolean
         ' A null filename throws here, because the extension is lower-cased before any check.
         Dim extension As String = System.IO.Path.GetExtension(filename).ToLowerInvariant
-        ' The list is matched by substring, not split into entries.
-        If _VideoFormats.IndexOf(extension) > -1 Then Return True
+        ' The list is split into entries, so only a whole extension matches.
+        If Array.IndexOf(_VideoFormats.Split(" "c), extension) > -1 Then Return True
         Return False
     End Function
 
     Public Shared Function IsAudioFile(ByVal filename As String) As Boolean
         Dim extension As String = System.IO.Path.GetExtension(filename).ToLowerInvariant
-        If _AudioFormats.IndexOf(extension) > -1 Then Return True
+        If Array.IndexOf(_AudioFormats.Split(" "c), extension) > -1 Then Return True
         Return False
     End Function
 
     Public Shared Function IsKaraokeFile(ByVal filename As String) As Boolean
         Dim extension As String = System.IO.Path.GetExtension(filename).ToLowerInvariant
-        If _KaraokeFormats.IndexOf(extension) > -1 Then Return True
+        If Array.IndexOf(_KaraokeFormats.Split(" "c), extension) > -1 Then Return True
         Return False
     End Function
 

@@ -50,6 +50,9 @@ Public Class BassLibraryTests
         Assert.True(BassLibrary.IsVideoFile("clip.avi"))
         Assert.True(BassLibrary.IsAudioFile("track.mp3"))
         Assert.False(BassLibrary.IsVideoFile("track.mp3"))
+        ' Only a whole listed extension counts: none, or a part of one, is no kind of file.
+        Assert.False(BassLibrary.IsVideoFile("tone") OrElse BassLibrary.IsAudioFile("tone") OrElse BassLibrary.IsKaraokeFile("tone"))
+        Assert.False(BassLibrary.IsVideoFile("tone.mp") OrElse BassLibrary.IsAudioFile("tone.mp") OrElse BassLibrary.IsKaraokeFile("song.cd"))
     End Sub
 
 End Class
