@@ -29,9 +29,9 @@ Public Class VideoWindow
 
         If moveToSecondarydisplay Then
             If Screen.AllScreens.Length > 1 Then
-                ' Index 1 is the second entry in Screen.AllScreens. With one screen, the primary
-                ' is used instead.
-                targetScreen = Screen.AllScreens(1)
+                ' The first screen that is not the primary, as Screen.AllScreens has no fixed
+                ' order. With one screen, the primary is used instead.
+                targetScreen = Array.Find(Screen.AllScreens, Function(s) Not s.Primary)
             Else
                 targetScreen = Screen.PrimaryScreen
             End If
