@@ -120,8 +120,6 @@ Public Shared Property ThrowErrorsAsException() As Boolean
     End Function
 
     Public Shared Sub InitBass(ByVal myHandle As System.IntPtr, ByVal applicationFolder As String, Optional ByVal device As Integer = -1, Optional ByVal freq As Integer = 44100)
-        Dim res As Boolean = False
-
         ' Registration has to come before BASS_Init to take effect.
         BassNet.Registration("registered.user@mail.example", "YOUR-REGISTRATION-KEY")
 
@@ -129,7 +127,7 @@ Public Shared Property ThrowErrorsAsException() As Boolean
         ' selects the default output device. If init fails, nothing below runs, no error is raised
         ' and loadedPlugIns stays Nothing.
         If (Bass.BASS_Init(device, freq, BASSInit.BASS_DEVICE_DEFAULT Or BASSInit.BASS_DEVICE_LATENCY, myHandle, Nothing)) Then
-            res = Bass.BASS_Start()
+            Bass.BASS_Start()
             ' get information about the device and store the DSound latency value (return the recommended minimum HMUSIC/HSTREAM buffer length)
             Dim info As BASS_INFO = New BASS_INFO()
             Bass.BASS_GetInfo(info)
@@ -143,11 +141,10 @@ Public Shared Property ThrowErrorsAsException() As Boolean
     End Sub
 
     Public Shared Sub TerminateBass()
-        Dim res As Boolean = False
         ' Stop, then free the device, then unload the native library; the results are not checked.
-        res = Bass.BASS_Stop()
-        res = Bass.BASS_Free()
-        res = Bass.FreeMe()
+        Bass.BASS_Stop()
+        Bass.BASS_Free()
+        Bass.FreeMe()
     End Sub
 
 #Region "MessageBox & Exceptions"
@@ -157,8 +154,6 @@ Public Shared Property ThrowErrorsAsException() As Boolean
     ''' text.
     ''' </summary>
     Private Shared Function BASS_GetErrorDescription(ByRef errorCode As Integer) As String
-        Dim ErrorMessage As String = ""
-
         Select Case (errorCode)
             Case BASSError.BASS_OK
                 Return "All is OK"
@@ -272,8 +267,7 @@ Public Shared Property ThrowErrorsAsException() As Boolean
             Case BASSError.BASS_ERROR_VST_NORT
                 Return "BassVst: The given effect does not support realtime processing"
             Case Else
-                ErrorMessage = ""
-                Return ErrorMessage
+                Return ""
         End Select
     End Function
 
